@@ -54,8 +54,9 @@ Partial Public Class frmMain
                     '最小化して起動
                     Me.WindowState = FormWindowState.Minimized
                     ' Shown sends and ends without user input in this mode, so the window is kept
-                    ' minimized and off the taskbar.
-                    Me.ShowInTaskbar = False
+                    ' minimized and off the taskbar. (Mono recreates the window here and never
+                    ' finishes loading, so it only minimizes there.)
+                    If Environment.OSVersion.Platform = PlatformID.Win32NT Then Me.ShowInTaskbar = False
                 Else
                     ErrorLog("コマンドライン引数はグループ番号を１つ指定して下さい。")
                     End
@@ -176,7 +177,7 @@ Partial Public Class frmMain
         Me.mnuSend.PerformClick()
     End Sub
 
-    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles numExit.Click
+    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click
         Try
             Me.Close()
         Catch ex As Exception
@@ -776,6 +777,8 @@ Partial Public Class frmMain
         Try
             If Me.TabSelectISChanging = True Then Exit Sub 'フォーム・ロード中
             If Me.tabGroup.TabCount <= 0 Then Exit Sub
+            ' Mono selects the first tab while it is being added, before its settings exist.
+            If Me.PrevPageIndex > Me.SetteiData.GetUpperBound(0) Then Exit Sub
 
             ' Saves the tab being left, not the one just selected.
             Me.saveData(Me.PrevPageIndex)

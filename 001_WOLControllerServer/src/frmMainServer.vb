@@ -109,12 +109,12 @@ Partial Public Class frmMainServer
                 drData = mvwUsers.AddNew
 
                 drData.BeginEdit()
-                drData.Item("account_cd") = nodes(i).Item("account_cd").InnerText
-                Password = nodes(i).Item("pass").InnerText
+                drData.Item("userid") = nodes(i).Item("userid").InnerText
+                Password = nodes(i).Item("userpass").InnerText
                 Password = EncryptDecrypt.DecryptString(Password, "gtas")
-                drData.Item("pass") = Password
-                drData.Item("account_name") = nodes(i).Item("account_name").InnerText
-                drData.Item("group_name") = nodes(i).Item("group_name").InnerText
+                drData.Item("userpass") = Password
+                drData.Item("biko") = nodes(i).Item("biko").InnerText
+                drData.Item("groups") = nodes(i).Item("groups").InnerText
                 drData.EndEdit()
             Next i
             doc = Nothing
@@ -131,11 +131,11 @@ Partial Public Class frmMainServer
     Private Function GetUserDataView() As DataView
         Dim dt As DataTable
         dt = New DataTable()
-        dt.Columns.Add(New DataColumn("account_cd", GetType(System.String)))
-        dt.Columns.Add(New DataColumn("pass", GetType(System.String)))
-        dt.Columns.Add(New DataColumn("account_name", GetType(System.String)))
-        dt.Columns.Add(New DataColumn("group_name", GetType(System.String)))
-        ' Sorting is on account_cd as text, so "10" sorts before "9".
-        Return New DataView(dt, String.Empty, "account_cd", DataViewRowState.CurrentRows)
+        dt.Columns.Add(New DataColumn("userid", GetType(System.String)))
+        dt.Columns.Add(New DataColumn("userpass", GetType(System.String)))
+        dt.Columns.Add(New DataColumn("biko", GetType(System.String)))
+        dt.Columns.Add(New DataColumn("groups", GetType(System.String)))
+        ' Sorting is on userid as text, so "10" sorts before "9".
+        Return New DataView(dt, String.Empty, "userid", DataViewRowState.CurrentRows)
     End Function
 End Class

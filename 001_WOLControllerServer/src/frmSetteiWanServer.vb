@@ -105,7 +105,7 @@ Public Class frmSetteiWanServer
             Else
                 '通信ＯＫ
                 lsSpliter(0) = ":"
-                lsList = lsMsg.Split(lsSpliter, StringSplitOptions.None)
+                lsList = lsMsg.Split(lsSpliter, 2, StringSplitOptions.None)
 
                 If lsList(0) = "0" Then
                     'ユーザー認証OK
