@@ -59,6 +59,8 @@ Public Class frmUserKanri
         Dim i As Integer
         Try
             idx = lstUser.SelectedIndex
+            ' The row that AddNew has just made in the bound view has no values until btnAdd ends it.
+            If idx >= 0 AndAlso myUsers.Item(idx).IsNew Then Exit Sub
             If idx >= 0 Then
                 txtUserId.Text = CStr(myUsers.Item(lstUser.SelectedIndex)("userid"))
                 txtPass.Text = CStr(myUsers.Item(lstUser.SelectedIndex)("userpass"))
