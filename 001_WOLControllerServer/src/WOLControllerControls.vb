@@ -39,13 +39,6 @@ Namespace WOLControllerControls
             End Get
         End Property
 
-        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-            Dim myControl As MaskedTextBoxEditingControl = CType(Me.DataGridView.EditingControl, MaskedTextBoxEditingControl)
-            myControl.Mask = CType(Me.OwningColumn, DataGridViewMaskedTextBoxColumn).Mask
-            myControl.Text = Convert.ToString(Me.Value)
-        End Sub
-
     End Class
 
     Public Class MaskedTextBoxEditingControl
@@ -125,7 +118,10 @@ Namespace WOLControllerControls
             Return Me.Text
         End Function
 
+        ''' <summary>Takes the mask of the column and the value of the cell being edited.</summary>
         Public Sub PrepareEditingControlForEdit(ByVal selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
+            Me.Mask = CType(myGrid.CurrentCell.OwningColumn, DataGridViewMaskedTextBoxColumn).Mask
+            Me.Text = Convert.ToString(myGrid.CurrentCell.Value)
             If selectAll Then Me.SelectAll()
         End Sub
 

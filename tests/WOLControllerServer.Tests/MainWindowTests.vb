@@ -186,7 +186,13 @@ Public Class MainWindowTests
                     g.CurrentCell = g.Rows(1).Cells(2)
                     Assert.Equal(String.Empty, f.lblStatus.Text)
                     Assert.False(g.Rows(1).Cells(0).ReadOnly)
-                    g.Rows.Add(Nothing, "PC4", "001122334488")
+                    For Each aCell As DataGridViewCell In New DataGridViewCell() {g.Rows(3).Cells(1), g.Rows(3).Cells(2)}
+                        g.CurrentCell = aCell
+                        g.BeginEdit(True)
+                        g.EditingControl.Text = If(aCell.ColumnIndex = 1, "PC4", "001122334488")
+                        g.EndEdit()
+                    Next
+                    Assert.Equal("001122334488", g.Rows(3).Cells(2).Value)
                     Assert.True(g.Rows(3).Cells(0).ReadOnly)
 
                     Gui.Raise(f, "mnuAllCheck_MouseDown", left)
