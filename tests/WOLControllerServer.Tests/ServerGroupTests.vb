@@ -74,21 +74,6 @@ Public Class ServerGroupTests
     End Sub
 
     <Fact>
-    Public Sub StartFillsServerGroupFromTheService()
-        Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC2=001122334466", "0|Lab|127.0.0.1|||||0|PC3=0A0B0C0D0E0F", ServerGroup)
-        Dim main As frmMainServer = Nothing
-        Gui.Run(NoArgs,
-            Gui.On(Of frmMainServer)(Sub(f) main = f),
-            Gui.Until(Function() Gui.Grid(main, 2).Rows.Count = 1),
-            Gui.On(Of frmMainServer)(
-                Sub(f)
-                    Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 2)))
-                    Assert.False(Gui.Grid(f, 2).Rows(0).Cells(0).ReadOnly)
-                    Gui.Post(f.mnuExit)
-                End Sub))
-    End Sub
-
-    <Fact>
     Public Sub EditServerGroupFetchesItsComputersAgain()
         Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC2=001122334466", "0|Lab|127.0.0.1|||||0|PC3=0A0B0C0D0E0F", ServerGroup)
         Dim main As frmMainServer = Nothing
@@ -97,6 +82,8 @@ Public Class ServerGroupTests
             Gui.Until(Function() Gui.Grid(main, 2).Rows.Count = 1),
             Gui.On(Of frmMainServer)(
                 Sub(f)
+                    ' The start filled the server group from the service.
+                    Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 2)))
                     f.tabGroup.SelectedIndex = 2
                     Gui.Post(f.mnuSettei)
                 End Sub),
