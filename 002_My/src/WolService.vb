@@ -266,7 +266,7 @@ Partial Public NotInheritable Class WolService
 
             With myGroups(0)
                 For Each aMac As String In lsList(3).Split(New String() {HumeiOne}, StringSplitOptions.RemoveEmptyEntries)
-                    If .Records.Rows.Cast(Of DataRow).Any(Function(r) MacKey(CStr(r(1))) = MacKey(aMac)) Then
+                    If .Records.Rows.Cast(Of DataRow).Any(Function(r) CStr(r(1)) = aMac) Then
                         If .IpAddress IsNot Nothing Then
                             WOL.Send(.IpAddress, aMac, 7)
                         ElseIf Not String.IsNullOrEmpty(.Hostname) Then
@@ -299,10 +299,6 @@ Partial Public NotInheritable Class WolService
         If i < 0 OrElse CStr(myState._view(i)("userpass")) <> pass Then Return Nothing
         Dim ids() As String = CStr(myState._view(i)("groups")).Split(","c)
         Return myState._hostList.Where(Function(h) ids.Contains(h.Id.ToString) AndAlso (groupId Is Nothing OrElse h.Id.ToString = groupId)).ToArray
-    End Function
-
-    Private Shared Function MacKey(ByVal mac As String) As String
-        Return mac.Replace("-", String.Empty).Replace(":", String.Empty).Trim.ToUpperInvariant
     End Function
 
 #End Region

@@ -3,10 +3,8 @@
 
 Public NotInheritable Class SetupInfo
 
-    Private Shared myProductName As String = String.Empty
-
+    ''' <summary>Would set up the registration of this product; there is none to be had.</summary>
     Public Shared Sub InfoInit(ByVal appName As String, ByVal productName As String, ByVal trialDays As Integer)
-        myProductName = productName
     End Sub
 
     ''' <summary>Would read the registration; there is none to be had, so nothing changes.</summary>

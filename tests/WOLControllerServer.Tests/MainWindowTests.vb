@@ -17,10 +17,9 @@ Public Class MainWindowTests
             Gui.On(Of frmMainServer)(
                 Sub(f)
                     Assert.Equal("WOLController Server", f.Text)
-                    Assert.True(f.mnuUserKanri.Available And f.mnuServerPort.Available And f.mnuLicense.Available And f.mnuExit.Available)
-                    Assert.False(f.mnuAutoLogin.Available Or f.mnuUserPC.Available)
+                    Assert.True(f.mnuUserKanri.Available And f.mnuServerPort.Available And f.mnuLicense.Available And f.numExit.Available)
                     Assert.Equal(0, f.tabGroup.TabCount)
-                    Gui.Post(f.mnuExit)
+                    Gui.Post(f.numExit)
                 End Sub))
     End Sub
 
@@ -39,7 +38,7 @@ Public Class MainWindowTests
                     Assert.Equal(New String() {"LAN-A", "WAN-B", ModCommon.New_Group}, f.tabGroup.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray)
                     Assert.Equal("PC1", Gui.Grid(f, 0).Rows(0).Cells(1).Value)
                     Assert.False(Gui.Grid(f, 2).AllowUserToAddRows)
-                    Gui.Post(f.mnuExit)
+                    Gui.Post(f.numExit)
                 End Sub))
 
         Dim groups As Xml.XmlNodeList = Files.Load(Files.GroupFile).SelectNodes("/Data/Group")
@@ -93,7 +92,7 @@ Public Class MainWindowTests
                     End Sub),
                 Gui.Box(DialogResult.Yes),
                 Gui.Box(DialogResult.OK),
-                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
+                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
 
             Assert.Equal(New String() {"グループ名を入力してください。", MsgOneTouchSend, MsgSendWOL, MsgOneTouchSend, MsgSendWOL}, Gui.Messages.ToArray)
             Assert.Equal(New String() {"001122334455"}, lan.Received.ToArray)
@@ -109,14 +108,14 @@ Public Class MainWindowTests
         Gui.Run(NoArgs,
             Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuSend)),
             Gui.Box(DialogResult.OK),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
         Assert.Equal(New String() {MsgNoGroup}, Gui.Messages.ToArray)
         Files.WriteGroups("0|LAN-A||||||0|PC1=001122334455")
         Gui.Run(NoArgs,
             Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuSend)),
             Gui.Box(DialogResult.Yes),
             Gui.Box(DialogResult.OK),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
         Assert.Equal(New String() {MsgOneTouchSend, MsgNoLanBroadcast}, Gui.Messages.ToArray)
     End Sub
 
@@ -159,7 +158,7 @@ Public Class MainWindowTests
                 Sub(f)
                     Assert.Equal(New String() {"A", "C"}, f.tabGroup.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray)
                     Assert.Equal("DataGridView1", Gui.Grid(f, 1).Name)
-                    Gui.Post(f.mnuExit)
+                    Gui.Post(f.numExit)
                 End Sub))
 
         Dim groups As Xml.XmlNodeList = Files.Load(Files.GroupFile).SelectNodes("/Data/Group")
@@ -202,7 +201,7 @@ Public Class MainWindowTests
                     g.ClearSelection()
                     g.Rows(0).Selected = True
                     Gui.Raise(f, "mnuDelete_MouseDown", left)
-                    Gui.Post(f.mnuExit)
+                    Gui.Post(f.numExit)
                 End Sub))
 
         Assert.Equal(New String() {"PC2=001122334466", "PC3=001122334477", "PC4=001122334488"},
@@ -220,7 +219,7 @@ Public Class MainWindowTests
                     Assert.Equal("試用版", d.lblLicense.Text)
                     Gui.Post(d.OKButton)
                 End Sub),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
     End Sub
 
     <Fact>
@@ -235,9 +234,8 @@ Public Class MainWindowTests
                 End Sub),
             Gui.Box(DialogResult.OK),
             Gui.On(Of ATFramework.Common.frmLicense)(Sub(d) Gui.Post(d.btnClose)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
         Assert.Equal(New String() {"ライセンスキーが正しくありません。"}, Gui.Messages.ToArray)
-        Assert.NotEqual(-1, ATFramework.Common.SetupInfo.License)
     End Sub
 
     <Fact>

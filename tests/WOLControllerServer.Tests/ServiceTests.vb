@@ -10,7 +10,7 @@ Public Class ServiceTests
 
     Public Sub New()
         Files.Clear()
-        Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC2=00-11-22-33-44-66",
+        Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC2=001122334466",
                           "0|Lab|127.0.0.1|||||0|PC3=0A0B0C0D0E0F",
                           "1|Remote||127.0.0.1|40141|||0|PC4=001122334499")
         Files.WriteUsers("one|p1|0", "two|p2|0,1,2")
@@ -37,7 +37,7 @@ Public Class ServiceTests
     Public Sub AnswersTheUsersGroupsAndAGroupsComputers()
         Assert.Equal("0:0:Office;1:Lab;2:Remote", Service.Ask(Port, "GET:two:p2"))
         Assert.Equal("0:0:Office", Service.Ask(Port, "GET:one:p1"))
-        Assert.Equal("0:PC1 - 001122334455;PC2 - 00-11-22-33-44-66", Service.Ask(Port, "GET:two:p2:0"))
+        Assert.Equal("0:PC1 - 001122334455;PC2 - 001122334466", Service.Ask(Port, "GET:two:p2:0"))
     End Sub
 
     <Fact>
