@@ -545,19 +545,22 @@ Partial Public Class frmMain
 
                         For i As Integer = 0 To arr.GetUpperBound(0)
 
-                            myGrid.Rows.Add()
+                            ' "0:" (a group with no computers) gives one empty entry, which gets no row.
+                            If arr(i) <> String.Empty Then
+                                myGrid.Rows.Add()
 
-                            myGrid.Rows(s).Cells(DataGridViewCheckBoxColumnName).ReadOnly = False
+                                myGrid.Rows(s).Cells(DataGridViewCheckBoxColumnName).ReadOnly = False
 
-                            'パソコン名を設定
-                            myGrid.Rows(s).Cells(DataGridViewTextBoxColumnName).Value = arr(i).Substring(0, arr(i).IndexOf(Humei))
-                            Me.cellCheckData(myGrid, s, myGrid.Columns(DataGridViewTextBoxColumnName).Index)
+                                'パソコン名を設定
+                                myGrid.Rows(s).Cells(DataGridViewTextBoxColumnName).Value = arr(i).Substring(0, arr(i).IndexOf(Humei))
+                                Me.cellCheckData(myGrid, s, myGrid.Columns(DataGridViewTextBoxColumnName).Index)
 
-                            'MACアドレスを設定
-                            myGrid.Rows(s).Cells(DataGridViewMaskedTextBoxColumnName).Value = arr(i).Substring(arr(i).IndexOf(Humei) + 3)
-                            Me.cellCheckData(myGrid, s, myGrid.Columns(DataGridViewMaskedTextBoxColumnName).Index)
+                                'MACアドレスを設定
+                                myGrid.Rows(s).Cells(DataGridViewMaskedTextBoxColumnName).Value = arr(i).Substring(arr(i).IndexOf(Humei) + 3)
+                                Me.cellCheckData(myGrid, s, myGrid.Columns(DataGridViewMaskedTextBoxColumnName).Index)
 
-                            s += 1
+                                s += 1
+                            End If
 
                         Next
 
@@ -1715,7 +1718,7 @@ Partial Public Class frmMain
                     Return DialogResult.Cancel
             End Select
         Else
-            Return MessageBox.Show(sMessage, sTitle, eButtonType, eIconType)
+            Return MessageBox.Show(sMessage, sTitle, eButtonType, eIconType, eDefaultButton)
         End If
     End Function
 

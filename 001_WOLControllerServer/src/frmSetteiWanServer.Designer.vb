@@ -43,7 +43,7 @@ Partial Class frmSetteiWanServer
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(32, 12)
         Me.Label1.TabIndex = 2
-        Me.Label1.Text = "Port："
+        Me.Label1.Text = "Host："
         '
         'btnOk
         '
@@ -131,7 +131,7 @@ Partial Class frmSetteiWanServer
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(33, 12)
         Me.Label5.TabIndex = 4
-        Me.Label5.Text = "Host："
+        Me.Label5.Text = "Port："
         '
         'txtPort
         '

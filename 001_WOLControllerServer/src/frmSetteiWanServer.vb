@@ -154,7 +154,7 @@ Public Class frmSetteiWanServer
                         Else
 
                             lsSpliter(0) = ":"
-                            lsList = lsMsg.Split(lsSpliter, StringSplitOptions.None)
+                            lsList = lsMsg.Split(lsSpliter, 2, StringSplitOptions.None)
 
                             If lsList(0) = "0" Then
 

@@ -14,8 +14,8 @@ Public Class frmLicense
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.ClientSize = New Size(300, 110)
         Me.CancelButton = btnClose
-        Me.Controls.AddRange(New Control() {New Label With {.Text = "ユーザー名:", .Location = New Point(12, 15)}, txtUserName, _
-                                            New Label With {.Text = "ライセンスキー:", .Location = New Point(12, 43)}, txtKey, btnRegister, btnClose})
+        Me.Controls.AddRange(New Control() {New Label With {.Text = "ユーザー名:", .Location = New Point(12, 15), .AutoSize = True}, txtUserName, _
+                                            New Label With {.Text = "ライセンスキー:", .Location = New Point(12, 43), .AutoSize = True}, txtKey, btnRegister, btnClose})
     End Sub
 
     Private Sub btnRegister_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRegister.Click

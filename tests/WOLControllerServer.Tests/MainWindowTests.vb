@@ -153,6 +153,18 @@ Public Class MainWindowTests
                     f.tabGroup.SelectedIndex = 1
                     Gui.Post(f.mnuGrpDel)
                 End Sub),
+            Gui.Until(
+                Function()
+                    If Gui.Top.GetType.Name <> "MessageBoxForm" Then Return False
+                    ' Enter presses the question's focused button, No, so the group stays.
+                    CType(Gui.Top.ActiveControl, IButtonControl).PerformClick()
+                    Return True
+                End Function),
+            Gui.On(Of frmMainServer)(
+                Sub(f)
+                    Assert.Equal(3, f.tabGroup.TabCount)
+                    Gui.Post(f.mnuGrpDel)
+                End Sub),
             Gui.Box(DialogResult.Yes),
             Gui.On(Of frmMainServer)(
                 Sub(f)

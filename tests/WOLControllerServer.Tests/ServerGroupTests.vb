@@ -8,8 +8,8 @@ Public Class ServerGroupTests
 
     Public Sub New()
         Files.Clear()
-        Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC2=001122334466", "0|Lab|127.0.0.1|||||0|PC3=0A0B0C0D0E0F")
-        Files.WriteUsers("one|p1|0", "two|p2|0,1")
+        Files.WriteGroups("0|Office|127.0.0.1|||||0|PC1=001122334455,PC:2=001122334466", "0|Lab|127.0.0.1|||||0|PC3=0A0B0C0D0E0F", "0|Empty|127.0.0.1|||||0|")
+        Files.WriteUsers("one|p1|0", "two|p2|0,1,2")
         Files.WritePort(40130)
         myService = Service.Start()
     End Sub
@@ -41,12 +41,12 @@ Public Class ServerGroupTests
             FillDialog("one", "p1"),
             Gui.On(Of frmMainServer)(
                 Sub(f)
-                    Dim g As DataGridView = Gui.Grid(f, 2)
-                    Assert.Equal(New String() {"PC1=001122334455", "PC2=001122334466"}, Computers(g))
+                    Dim g As DataGridView = Gui.Grid(f, 3)
+                    Assert.Equal(New String() {"PC1=001122334455", "PC:2=001122334466"}, Computers(g))
                     Assert.True(g.Columns(2).ReadOnly And Not g.AllowUserToAddRows)
                     Gui.Post(f.numExit)
                 End Sub))
-        Dim myGroup As Xml.XmlNode = Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='2']")
+        Dim myGroup As Xml.XmlNode = Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='3']")
         Assert.Equal("2:one:0", myGroup("TabType").InnerText & ":" & myGroup("UserId").InnerText & ":" & myGroup("GroupId").InnerText)
         Assert.Equal("p1", ATFramework.Common.EncryptDecrypt.DecryptString(myGroup("Pass").InnerText, Kagi))
     End Sub
@@ -60,17 +60,17 @@ Public Class ServerGroupTests
             FillDialog("two", "p2"),
             Gui.On(Of frmSetteiWanServerGroup)(
                 Sub(d)
-                    Assert.Equal(New String() {"Office", "Lab"}, d.lstGroup.Items.Cast(Of String).ToArray)
+                    Assert.Equal(New String() {"Office", "Lab", "Empty"}, d.lstGroup.Items.Cast(Of String).ToArray)
                     d.lstGroup.SelectedIndex = 1
                     Gui.Post(d.btnOk)
                 End Sub),
             Gui.On(Of frmMainServer)(
                 Sub(f)
-                    Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 2)))
+                    Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 3)))
                     Gui.Post(f.numExit)
                 End Sub))
         Assert.Equal(New String() {"ユーザー名、パスワードを確認してください。"}, Gui.Messages.ToArray)
-        Assert.Equal("1", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='2']/GroupId").InnerText)
+        Assert.Equal("1", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='3']/GroupId").InnerText)
     End Sub
 
     <Fact>
@@ -94,15 +94,17 @@ Public Class ServerGroupTests
                 End Sub),
             Gui.On(Of frmSetteiWanServerGroup)(
                 Sub(d)
-                    d.lstGroup.SelectedIndex = 0
+                    d.lstGroup.SelectedIndex = 2
                     Gui.Post(d.btnOk)
                 End Sub),
             Gui.On(Of frmMainServer)(
                 Sub(f)
-                    Assert.Equal(New String() {"PC1=001122334455", "PC2=001122334466"}, Computers(Gui.Grid(f, 2)))
+                    ' The group picked has no computers.
+                    Assert.Empty(Computers(Gui.Grid(f, 2)))
                     Gui.Post(f.numExit)
                 End Sub))
-        Assert.Equal("0", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='2']/GroupId").InnerText)
+        Assert.Empty(Gui.Messages)
+        Assert.Equal("2", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='2']/GroupId").InnerText)
     End Sub
 
     <Fact>
