@@ -1564,6 +1564,17 @@ Partial Public Class frmMain
         AddHandler newDataGridView.RowValidating, AddressOf datagridview_RowValidating
         AddHandler newDataGridView.RowsAdded, AddressOf datagridview_RowsAdded
         AddHandler newDataGridView.CellEnter, AddressOf datagridview_CellEnter
+        ' Mono raises no RowValidating and no CellMouseClick on headers: a cell is checked once its
+        ' edit has ended (a new row holds its values only then), and a click on a header is handed
+        ' on as Windows raises it.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+            AddHandler newDataGridView.CellEndEdit, Sub(s, e) Me.BeginInvoke(New MethodInvoker(Sub() Me.cellCheckData(CType(s, DataGridView), e.RowIndex, e.ColumnIndex)))
+            AddHandler newDataGridView.MouseClick,
+                Sub(s, e)
+                    Dim hit As DataGridView.HitTestInfo = CType(s, DataGridView).HitTest(e.X, e.Y)
+                    If {DataGridViewHitTestType.ColumnHeader, DataGridViewHitTestType.RowHeader, DataGridViewHitTestType.TopLeftHeader}.Contains(hit.Type) Then datagridview_CellMouseClick(s, New DataGridViewCellMouseEventArgs(hit.ColumnIndex, hit.RowIndex, e.X, e.Y, e))
+                End Sub
+        End If
         newDataGridView.Dock = DockStyle.Fill
         newPage.Controls.Add(newDataGridView)
         newPage.Name = TabPage & Me.tabGroup.TabCount.ToString

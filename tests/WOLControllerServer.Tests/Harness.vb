@@ -99,9 +99,9 @@ Friend NotInheritable Class Gui
         Top.BeginInvoke(action)
     End Sub
 
-    ''' <summary>Calls one of the form's own event handlers, as the control would.</summary>
-    Public Shared Sub Raise(ByVal target As frmMain, ByVal handler As String, ByVal e As EventArgs)
-        GetType(frmMain).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {target, e})
+    ''' <summary>Raises a control's or menu item's own mouse event (OnMouseClick, OnMouseDown), as a click there does.</summary>
+    Public Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal e As MouseEventArgs)
+        target.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {GetType(MouseEventArgs)}, Nothing).Invoke(target, New Object() {e})
     End Sub
 
     Public Shared Function Grid(ByVal main As frmMain, ByVal index As Integer) As DataGridView

@@ -179,14 +179,22 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub GridMarksBadMacAndItsMenusCheckAndDeleteRows()
-        ' Mono's DataGridView never raises RowValidating, so the checks run on loading and on entering a red cell.
+    Public Sub GridChecksLoadedAndTypedCellsAndItsHeaderMenusCheckAndDeleteRows()
+        ' Mono's DataGridView raises no RowValidating: cells are checked on loading, on entering a red cell and when an edit ends.
         Files.WriteGroups("0|A|127.0.0.1|||||0|PC1=001122334455,PC2=12345,PC3=001122334477")
         Dim left As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        Dim g As DataGridView = Nothing
+        Dim type As Action(Of DataGridViewCell, String) =
+            Sub(aCell, text)
+                g.CurrentCell = aCell
+                g.BeginEdit(True)
+                g.EditingControl.Text = text
+                g.EndEdit()
+            End Sub
         Gui.Run(NoArgs,
             Gui.On(Of frmMainServer)(
                 Sub(f)
-                    Dim g As DataGridView = Gui.Grid(f, 0)
+                    g = Gui.Grid(f, 0)
                     Assert.Equal(Color.Red, g.Rows(1).Cells(2).Style.BackColor)
                     Assert.True(g.Rows(1).Cells(0).ReadOnly)
                     Assert.False(g.Rows(0).Cells(0).ReadOnly)
@@ -197,22 +205,29 @@ Public Class MainWindowTests
                     g.CurrentCell = g.Rows(1).Cells(2)
                     Assert.Equal(String.Empty, f.lblStatus.Text)
                     Assert.False(g.Rows(1).Cells(0).ReadOnly)
-                    For Each aCell As DataGridViewCell In New DataGridViewCell() {g.Rows(3).Cells(1), g.Rows(3).Cells(2)}
-                        g.CurrentCell = aCell
-                        g.BeginEdit(True)
-                        g.EditingControl.Text = If(aCell.ColumnIndex = 1, "PC4", "001122334488")
-                        g.EndEdit()
-                    Next
-                    Assert.Equal("001122334488", g.Rows(3).Cells(2).Value)
+                    type(g.Rows(3).Cells(1), "PC4")
+                    type(g.Rows(3).Cells(2), "0011")
+                End Sub),
+            Gui.On(Of frmMainServer)(
+                Sub(f)
+                    Assert.Equal(New Color() {g.DefaultCellStyle.BackColor, Color.Red}, New Color() {g.Rows(3).Cells(1).Style.BackColor, g.Rows(3).Cells(2).Style.BackColor})
+                    Assert.Equal(MsgWanLanMacType, f.lblStatus.Text)
                     Assert.True(g.Rows(3).Cells(0).ReadOnly)
-
-                    Gui.Raise(f, "mnuAllCheck_MouseDown", left)
+                    type(g.Rows(3).Cells(2), "001122334488")
+                End Sub),
+            Gui.On(Of frmMainServer)(
+                Sub(f)
+                    Assert.False(g.Rows(3).Cells(0).ReadOnly)
+                    ' Right clicks on the check column's header and on a row header open their menus.
+                    Gui.Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, g.GetColumnDisplayRectangle(0, False).X + 5, g.ColumnHeadersHeight \ 2, 0))
+                    Assert.True(f.ContextMenuStripSendCheck.Visible)
+                    Gui.Raise(f.mnuAllCheck, "OnMouseDown", left)
                     Assert.All(g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(True, r.Cells(0).Value))
-                    Gui.Raise(f, "mnuAllNonCheck_MouseDown", left)
+                    Gui.Raise(f.mnuAllNonCheck, "OnMouseDown", left)
                     Assert.All(g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(False, r.Cells(0).Value))
-                    g.ClearSelection()
-                    g.Rows(0).Selected = True
-                    Gui.Raise(f, "mnuDelete_MouseDown", left)
+                    Gui.Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, g.RowHeadersWidth \ 2, g.GetRowDisplayRectangle(0, False).Y + 5, 0))
+                    Assert.True(f.ContextMenuStripDel.Visible)
+                    Gui.Raise(f.mnuDelete, "OnMouseDown", left)
                     Gui.Post(f.numExit)
                 End Sub))
 
