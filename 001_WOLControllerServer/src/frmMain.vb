@@ -1565,15 +1565,27 @@ Partial Public Class frmMain
         AddHandler newDataGridView.RowsAdded, AddressOf datagridview_RowsAdded
         AddHandler newDataGridView.CellEnter, AddressOf datagridview_CellEnter
         ' Mono raises no RowValidating and no CellMouseClick on headers: a cell is checked once its
-        ' edit has ended (a new row holds its values only then), and a click on a header is handed
-        ' on as Windows raises it.
+        ' edit has ended (a new row holds its values only then) if its row is still there, and a
+        ' click on a header is handed on as Windows raises it. A corner click selects the rows, as
+        ' SelectAll does on Windows, and the checkbox column is not sorted: Mono's sorter fails on
+        ' checkboxes never set.
         If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
-            AddHandler newDataGridView.CellEndEdit, Sub(s, e) Me.BeginInvoke(New MethodInvoker(Sub() Me.cellCheckData(CType(s, DataGridView), e.RowIndex, e.ColumnIndex)))
+            AddHandler newDataGridView.CellEndEdit,
+                Sub(s, e)
+                    Dim myRow As DataGridViewRow = CType(s, DataGridView).Rows(e.RowIndex)
+                    Me.BeginInvoke(New MethodInvoker(Sub() If CType(s, DataGridView).Rows.Contains(myRow) Then Me.cellCheckData(CType(s, DataGridView), myRow.Index, e.ColumnIndex)))
+                End Sub
             AddHandler newDataGridView.MouseClick,
                 Sub(s, e)
                     Dim hit As DataGridView.HitTestInfo = CType(s, DataGridView).HitTest(e.X, e.Y)
                     If {DataGridViewHitTestType.ColumnHeader, DataGridViewHitTestType.RowHeader, DataGridViewHitTestType.TopLeftHeader}.Contains(hit.Type) Then datagridview_CellMouseClick(s, New DataGridViewCellMouseEventArgs(hit.ColumnIndex, hit.RowIndex, e.X, e.Y, e))
+                    If hit.Type = DataGridViewHitTestType.TopLeftHeader Then
+                        For Each aRow As DataGridViewRow In CType(s, DataGridView).Rows
+                            aRow.Selected = True
+                        Next
+                    End If
                 End Sub
+            newDataGridViewTextBoxColumn.SortMode = DataGridViewColumnSortMode.NotSortable
         End If
         newDataGridView.Dock = DockStyle.Fill
         newPage.Controls.Add(newDataGridView)

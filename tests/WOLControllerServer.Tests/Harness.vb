@@ -104,6 +104,15 @@ Friend NotInheritable Class Gui
         target.GetType.GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {GetType(MouseEventArgs)}, Nothing).Invoke(target, New Object() {e})
     End Sub
 
+    ''' <summary>Clicks a cell with the left button through the grid's own events, as a click on its check box does.</summary>
+    Public Shared Sub ClickCell(ByVal g As DataGridView, ByVal column As Integer, ByVal row As Integer)
+        Dim myRect As Rectangle = g.GetCellDisplayRectangle(column, row, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, myRect.X + myRect.Width \ 2, myRect.Y + myRect.Height \ 2, 0)
+        Raise(g, "OnMouseDown", e)
+        Raise(g, "OnMouseUp", e)
+        Raise(g, "OnMouseClick", e)
+    End Sub
+
     Public Shared Function Grid(ByVal main As frmMain, ByVal index As Integer) As DataGridView
         Return CType(main.tabGroup.TabPages(index).Controls(0), DataGridView)
     End Function

@@ -181,7 +181,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub GridChecksLoadedAndTypedCellsAndItsHeaderMenusCheckAndDeleteRows()
         ' Mono's DataGridView raises no RowValidating: cells are checked on loading, on entering a red cell and when an edit ends.
-        Files.WriteGroups("0|A|127.0.0.1|||||0|PC1=001122334455,PC2=12345,PC3=001122334477")
+        Files.WriteGroups("0|A|127.0.0.1|||||0|PC1=001122334455,PC2=12345,PC3=001122334477", "0|B|127.0.0.1|||||0|PC5=001122334499,PC6=0011223344AA")
         Dim left As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
         Dim g As DataGridView = Nothing
         Dim type As Action(Of DataGridViewCell, String) =
@@ -218,13 +218,27 @@ Public Class MainWindowTests
             Gui.On(Of frmMainServer)(
                 Sub(f)
                     Assert.False(g.Rows(3).Cells(0).ReadOnly)
-                    ' Right clicks on the check column's header and on a row header open their menus.
-                    Gui.Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, g.GetColumnDisplayRectangle(0, False).X + 5, g.ColumnHeadersHeight \ 2, 0))
+                    ' Group B's check boxes were never set. A right click on the check column's header
+                    ' opens its menu; one on the corner selects every row for Delete, and the check box
+                    ' ticked and left current is not checked once its row is gone.
+                    f.tabGroup.SelectedIndex = 1
+                    Dim b As DataGridView = Gui.Grid(f, 1)
+                    Gui.Raise(b, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, b.GetColumnDisplayRectangle(0, False).X + 5, b.ColumnHeadersHeight \ 2, 0))
                     Assert.True(f.ContextMenuStripSendCheck.Visible)
                     Gui.Raise(f.mnuAllCheck, "OnMouseDown", left)
-                    Assert.All(g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(True, r.Cells(0).Value))
+                    Assert.All(b.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(True, r.Cells(0).Value))
                     Gui.Raise(f.mnuAllNonCheck, "OnMouseDown", left)
-                    Assert.All(g.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(False, r.Cells(0).Value))
+                    Assert.All(b.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow), Sub(r) Assert.Equal(False, r.Cells(0).Value))
+                    Gui.ClickCell(b, 0, 0)
+                    Gui.Raise(b, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
+                    Assert.True(f.ContextMenuStripDel.Visible)
+                    Gui.Raise(f.mnuDelete, "OnMouseDown", left)
+                End Sub),
+            Gui.On(Of frmMainServer)(
+                Sub(f)
+                    Assert.Equal(1, Gui.Grid(f, 1).Rows.Count)
+                    ' A right click on a row header opens the delete menu for that row.
+                    f.tabGroup.SelectedIndex = 0
                     Gui.Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, g.RowHeadersWidth \ 2, g.GetRowDisplayRectangle(0, False).Y + 5, 0))
                     Assert.True(f.ContextMenuStripDel.Visible)
                     Gui.Raise(f.mnuDelete, "OnMouseDown", left)

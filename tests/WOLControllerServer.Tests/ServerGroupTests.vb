@@ -85,6 +85,8 @@ Public Class ServerGroupTests
                     ' The start filled the server group from the service.
                     Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 2)))
                     f.tabGroup.SelectedIndex = 2
+                    ' Its check box is ticked and left current while the group is picked again.
+                    Gui.ClickCell(Gui.Grid(f, 2), 0, 0)
                     Gui.Post(f.mnuSettei)
                 End Sub),
             Gui.On(Of frmSetteiWanServer)(
@@ -99,7 +101,7 @@ Public Class ServerGroupTests
                 End Sub),
             Gui.On(Of frmMainServer)(
                 Sub(f)
-                    ' The group picked has no computers.
+                    ' The group picked has no computers, and the check of the row that was ticked is skipped.
                     Assert.Empty(Computers(Gui.Grid(f, 2)))
                     Gui.Post(f.numExit)
                 End Sub))
