@@ -1572,15 +1572,15 @@ Partial Public Class frmMain
         If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
             AddHandler newDataGridView.CellEndEdit,
                 Sub(s, e)
-                    Dim myRow As DataGridViewRow = CType(s, DataGridView).Rows(e.RowIndex)
-                    Me.BeginInvoke(New MethodInvoker(Sub() If CType(s, DataGridView).Rows.Contains(myRow) Then Me.cellCheckData(CType(s, DataGridView), myRow.Index, e.ColumnIndex)))
+                    Dim myRow As DataGridViewRow = newDataGridView.Rows(e.RowIndex)
+                    Me.BeginInvoke(New MethodInvoker(Sub() If newDataGridView.Rows.Contains(myRow) Then Me.cellCheckData(newDataGridView, myRow.Index, e.ColumnIndex)))
                 End Sub
             AddHandler newDataGridView.MouseClick,
                 Sub(s, e)
-                    Dim hit As DataGridView.HitTestInfo = CType(s, DataGridView).HitTest(e.X, e.Y)
+                    Dim hit As DataGridView.HitTestInfo = newDataGridView.HitTest(e.X, e.Y)
                     If {DataGridViewHitTestType.ColumnHeader, DataGridViewHitTestType.RowHeader, DataGridViewHitTestType.TopLeftHeader}.Contains(hit.Type) Then datagridview_CellMouseClick(s, New DataGridViewCellMouseEventArgs(hit.ColumnIndex, hit.RowIndex, e.X, e.Y, e))
                     If hit.Type = DataGridViewHitTestType.TopLeftHeader Then
-                        For Each aRow As DataGridViewRow In CType(s, DataGridView).Rows
+                        For Each aRow As DataGridViewRow In newDataGridView.Rows
                             aRow.Selected = True
                         Next
                     End If
