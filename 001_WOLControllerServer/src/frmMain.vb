@@ -342,9 +342,9 @@ Partial Public Class frmMain
                         myGrid.Rows(s).Cells(DataGridViewMaskedTextBoxColumnName).Value = arr(i).Substring(arr(i).IndexOf(Humei) + 3)
                         Me.cellCheckData(myGrid, s, myGrid.Columns(DataGridViewMaskedTextBoxColumnName).Index)
 
-                    End If
+                        s = s + 1
 
-                    s = s + 1
+                    End If
 
                 Next
 
@@ -1691,9 +1691,9 @@ Partial Public Class frmMain
 
         Catch ex As System.Net.Sockets.SocketException
 
-            ' Only this error code gets the two-line message; other socket errors go to the
-            ' caller.
-            If ex.ErrorCode = CDbl("&H80004005") Then
+            ' A socket failure carries E_FAIL as its HResult (ErrorCode is the native code) and
+            ' gets the two-line message; anything else goes to the caller.
+            If ex.HResult = &H80004005 Then
 
                 ShowMessageBox(MsgGiJuWanNowait & Environment.NewLine & MsgGiJuWanNowait1, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else

@@ -51,6 +51,7 @@ Partial Public Class frmMainServer
             objfrm.Groups = Groups
             objfrm.Users = Me.mvwUsers
             objfrm.ShowDialog()
+            objfrm.Dispose()
             ' Rebuilds the list from the file once the dialog closes.
             ViewUsers()
         Catch exp As Exception

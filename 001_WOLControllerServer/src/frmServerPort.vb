@@ -93,9 +93,10 @@ Public Class frmServerPort
 
             Dim sc As New ServiceController("WOLControllerServer", Environment.MachineName)
             sc.Stop()
-            ' This call waits up to 15 seconds for Stopped, so Start is not sent while the stop is
-            ' still pending.
+            ' This call waits up to 15 seconds for Stopped and shows a longer wait; Start is sent
+            ' only once the service has stopped.
             ShowServiceStatus()
+            sc.WaitForStatus(ServiceControllerStatus.Stopped, New TimeSpan(0, 0, 15))
             sc.Start()
             ShowServiceStatus()
 
@@ -240,9 +241,10 @@ Public Class frmServerPort
             writer.Close()
             xmlDoc = Nothing
         Catch ex As XmlException
-            ' A malformed file is deleted without a message, so the next call recreates it with an
-            ' empty Server root.
+            ' A malformed file is deleted without a message and recreated at once with an empty
+            ' Server root, so the entered port is still saved.
             System.IO.File.Delete(Application.StartupPath() & "\" & "WOLControllerServer.xml")
+            LoadPortNumber()
         Catch ex As Exception
             Throw ex
         End Try

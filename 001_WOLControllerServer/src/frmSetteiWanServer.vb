@@ -130,6 +130,7 @@ Public Class frmSetteiWanServer
                         groupSourceSelect.ShowDialog()
 
                         msGroupId = CStr(groupSourceSelect.SelectedGroupId)
+                        groupSourceSelect.Dispose()
 
                     ElseIf lasGroups(0) = String.Empty Then
                         'グループははじめて (未使用)
