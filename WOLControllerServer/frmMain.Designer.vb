@@ -30,7 +30,7 @@ Partial Class frmMain
         Me.mnuSosa = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuSend = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
-        Me.numExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuEdit = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuGupAdd = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuGrpAddLan = New System.Windows.Forms.ToolStripMenuItem()
@@ -105,7 +105,7 @@ Partial Class frmMain
         '
         'mnuSosa
         '
-        Me.mnuSosa.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSend, Me.ToolStripSeparator5, Me.numExit})
+        Me.mnuSosa.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSend, Me.ToolStripSeparator5, Me.mnuExit})
         Me.mnuSosa.Name = "mnuSosa"
         Me.mnuSosa.Size = New System.Drawing.Size(56, 18)
         Me.mnuSosa.Text = "操作(&O)"
@@ -121,11 +121,11 @@ Partial Class frmMain
         Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
         Me.ToolStripSeparator5.Size = New System.Drawing.Size(106, 6)
         '
-        'numExit
+        'mnuExit
         '
-        Me.numExit.Name = "numExit"
-        Me.numExit.Size = New System.Drawing.Size(109, 22)
-        Me.numExit.Text = "終了(&X)"
+        Me.mnuExit.Name = "mnuExit"
+        Me.mnuExit.Size = New System.Drawing.Size(109, 22)
+        Me.mnuExit.Text = "終了(&X)"
         '
         'mnuEdit
         '
@@ -413,7 +413,7 @@ Partial Class frmMain
     Friend WithEvents mnuGrpAddServer As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuGrpDel As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSend As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents numExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents mnuVersion As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuContents As System.Windows.Forms.ToolStripMenuItem

@@ -177,7 +177,7 @@ Partial Public Class frmMain
         Me.mnuSend.PerformClick()
     End Sub
 
-    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles numExit.Click
+    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click
         Try
             Me.Close()
         Catch ex As Exception

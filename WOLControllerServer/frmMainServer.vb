@@ -19,7 +19,7 @@ Partial Public Class frmMainServer
 
     Private Sub frmMainServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.numExit.Visible = True
+            Me.mnuExit.Visible = True
             Me.mnuServerPort.Visible = True
             Me.mnuUserKanri.Visible = True
             Me.mnuLicense.Visible = True

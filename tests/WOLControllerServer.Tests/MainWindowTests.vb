@@ -17,9 +17,9 @@ Public Class MainWindowTests
             Gui.On(Of frmMainServer)(
                 Sub(f)
                     Assert.Equal("WOLController Server", f.Text)
-                    Assert.True(f.mnuUserKanri.Available And f.mnuServerPort.Available And f.mnuLicense.Available And f.numExit.Available)
+                    Assert.True(f.mnuUserKanri.Available And f.mnuServerPort.Available And f.mnuLicense.Available And f.mnuExit.Available)
                     Assert.Equal(0, f.tabGroup.TabCount)
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
     End Sub
 
@@ -38,7 +38,7 @@ Public Class MainWindowTests
                     Assert.Equal(New String() {"LAN-A", "WAN-B", ModCommon.New_Group}, f.tabGroup.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray)
                     Assert.Equal("PC1", Gui.Grid(f, 0).Rows(0).Cells(1).Value)
                     Assert.False(Gui.Grid(f, 2).AllowUserToAddRows)
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
 
         Dim groups As Xml.XmlNodeList = Files.Load(Files.GroupFile).SelectNodes("/Data/Group")
@@ -92,7 +92,7 @@ Public Class MainWindowTests
                     End Sub),
                 Gui.Box(DialogResult.Yes),
                 Gui.Box(DialogResult.OK),
-                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
 
             Assert.Equal(New String() {"グループ名を入力してください。", MsgOneTouchSend, MsgSendWOL, MsgOneTouchSend, MsgSendWOL}, Gui.Messages.ToArray)
             Assert.Equal(New String() {"001122334455"}, lan.Received.ToArray)
@@ -108,14 +108,14 @@ Public Class MainWindowTests
         Gui.Run(NoArgs,
             Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuSend)),
             Gui.Box(DialogResult.OK),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {MsgNoGroup}, Gui.Messages.ToArray)
         Files.WriteGroups("0|LAN-A||||||0|PC1=001122334455")
         Gui.Run(NoArgs,
             Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuSend)),
             Gui.Box(DialogResult.Yes),
             Gui.Box(DialogResult.OK),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {MsgOneTouchSend, MsgNoLanBroadcast}, Gui.Messages.ToArray)
     End Sub
 
@@ -170,7 +170,7 @@ Public Class MainWindowTests
                 Sub(f)
                     Assert.Equal(New String() {"A", "C"}, f.tabGroup.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray)
                     Assert.Equal("DataGridView1", Gui.Grid(f, 1).Name)
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
 
         Dim groups As Xml.XmlNodeList = Files.Load(Files.GroupFile).SelectNodes("/Data/Group")
@@ -242,7 +242,7 @@ Public Class MainWindowTests
                     Gui.Raise(g, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, g.RowHeadersWidth \ 2, g.GetRowDisplayRectangle(0, False).Y + 5, 0))
                     Assert.True(f.ContextMenuStripDel.Visible)
                     Gui.Raise(f.mnuDelete, "OnMouseDown", left)
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
 
         Assert.Equal(New String() {"PC2=001122334466", "PC3=001122334477", "PC4=001122334488"},
@@ -260,7 +260,7 @@ Public Class MainWindowTests
                     Assert.Equal("試用版", d.lblLicense.Text)
                     Gui.Post(d.OKButton)
                 End Sub),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
     End Sub
 
     <Fact>
@@ -275,7 +275,7 @@ Public Class MainWindowTests
                 End Sub),
             Gui.Box(DialogResult.OK),
             Gui.On(Of ATFramework.Common.frmLicense)(Sub(d) Gui.Post(d.btnClose)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {"ライセンスキーが正しくありません。"}, Gui.Messages.ToArray)
     End Sub
 

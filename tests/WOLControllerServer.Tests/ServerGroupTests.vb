@@ -44,7 +44,7 @@ Public Class ServerGroupTests
                     Dim g As DataGridView = Gui.Grid(f, 3)
                     Assert.Equal(New String() {"PC1=001122334455", "PC:2=001122334466"}, Computers(g))
                     Assert.True(g.Columns(2).ReadOnly And Not g.AllowUserToAddRows)
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
         Dim myGroup As Xml.XmlNode = Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='3']")
         Assert.Equal("2:one:0", myGroup("TabType").InnerText & ":" & myGroup("UserId").InnerText & ":" & myGroup("GroupId").InnerText)
@@ -67,7 +67,7 @@ Public Class ServerGroupTests
             Gui.On(Of frmMainServer)(
                 Sub(f)
                     Assert.Equal(New String() {"PC3=0A0B0C0D0E0F"}, Computers(Gui.Grid(f, 3)))
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
         Assert.Equal(New String() {"ユーザー名、パスワードを確認してください。"}, Gui.Messages.ToArray)
         Assert.Equal("1", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='3']/GroupId").InnerText)
@@ -103,7 +103,7 @@ Public Class ServerGroupTests
                 Sub(f)
                     ' The group picked has no computers, and the check of the row that was ticked is skipped.
                     Assert.Empty(Computers(Gui.Grid(f, 2)))
-                    Gui.Post(f.numExit)
+                    Gui.Post(f.mnuExit)
                 End Sub))
         Assert.Empty(Gui.Messages)
         Assert.Equal("2", Files.Load(Files.GroupFile).SelectSingleNode("/Data/Group[@Key='2']/GroupId").InnerText)
@@ -125,7 +125,7 @@ Public Class ServerGroupTests
                     End Sub),
                 Gui.Box(DialogResult.Yes),
                 Gui.Box(DialogResult.OK),
-                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+                Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
             Assert.Equal(New String() {MsgOneTouchSend, MsgSendWOL}, Gui.Messages.ToArray)
             Assert.Equal(New String() {"001122334466"}, lan.Received.ToArray)
         End Using

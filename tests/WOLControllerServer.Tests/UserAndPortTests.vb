@@ -33,7 +33,7 @@ Public Class UserAndPortTests
             EditUser("alice", "pw9", Function(d) d.btnUpd, 0, 1),
             Gui.Box(DialogResult.OK),
             Gui.On(Of frmUserKanri)(Sub(d) Gui.Post(d.btnOk)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {"ユーザ情報を追加しました。", "ユーザ情報を更新しました。"}, Gui.Messages.ToArray)
         Dim myUser As Xml.XmlNode = Files.Load(Files.UserFile).SelectSingleNode("/myUsers/account")
         Assert.Equal("alice:note of alice:0,1", myUser("userid").InnerText & ":" & myUser("biko").InnerText & ":" & myUser("groups").InnerText)
@@ -52,7 +52,7 @@ Public Class UserAndPortTests
                 End Sub),
             Gui.Box(DialogResult.OK),
             Gui.On(Of frmUserKanri)(Sub(d) Gui.Post(d.btnOk)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {"ユーザ情報を削除しました。"}, Gui.Messages.ToArray)
         Assert.Equal(0, Files.Load(Files.UserFile).SelectNodes("/myUsers/account").Count)
     End Sub
@@ -71,7 +71,7 @@ Public Class UserAndPortTests
             EditUser("bob", "pw", Function(d) d.btnAdd),
             Gui.Box(DialogResult.OK),
             Gui.On(Of frmUserKanri)(Sub(d) Gui.Post(d.btnCancel)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {"ユーザIDが未入力です", "パスワードが未入力です", "同じユーザ名がすでに存在しています", "ユーザは1件までしか登録できません"}, Gui.Messages.ToArray)
         Assert.Equal(1, Files.Load(Files.UserFile).SelectNodes("/myUsers/account").Count)
     End Sub
@@ -126,7 +126,7 @@ Public Class UserAndPortTests
                     Assert.False(Answers(40122))
                     Gui.Post(d.btnCancel)
                 End Sub),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Empty(Gui.Messages)
         Assert.Equal("40122", Files.Load(Files.PortFile).DocumentElement("PortNumber").InnerText)
     End Sub
@@ -143,7 +143,7 @@ Public Class UserAndPortTests
             EnterPort("70000", Function(d) d.btnRunning),
             Gui.Box(DialogResult.OK),
             Gui.On(Of frmServerPort)(Sub(d) Gui.Post(d.btnCancel)),
-            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.numExit)))
+            Gui.On(Of frmMainServer)(Sub(f) Gui.Post(f.mnuExit)))
         Assert.Equal(New String() {"Please enter the port number", "Please enter the number", "Please enter between 0 - 65535"}, Gui.Messages.ToArray)
         Assert.Equal("40120", Files.Load(Files.PortFile).DocumentElement("PortNumber").InnerText)
     End Sub
