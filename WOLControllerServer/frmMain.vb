@@ -1532,30 +1532,30 @@ Partial Public Class frmMain
 
         Dim newPage As New TabPage
         Dim newDataGridView As New DataGridView
-        Dim newDataGridViewTextBoxColumn As DataGridViewCheckBoxColumn
+        Dim newDataGridViewCheckBoxColumn As DataGridViewCheckBoxColumn
 
-        newDataGridViewTextBoxColumn = New DataGridViewCheckBoxColumn
-        newDataGridViewTextBoxColumn.Name = DataGridViewCheckBoxColumnName
-        newDataGridViewTextBoxColumn.HeaderText = DataGridViewCheckBoxColumnHeaderText
-        newDataGridViewTextBoxColumn.Width = 25
+        newDataGridViewCheckBoxColumn = New DataGridViewCheckBoxColumn
+        newDataGridViewCheckBoxColumn.Name = DataGridViewCheckBoxColumnName
+        newDataGridViewCheckBoxColumn.HeaderText = DataGridViewCheckBoxColumnHeaderText
+        newDataGridViewCheckBoxColumn.Width = 25
+        newDataGridViewCheckBoxColumn.SortMode = DataGridViewColumnSortMode.Automatic
+        newDataGridView.Columns.Add(newDataGridViewCheckBoxColumn)
+
+        Dim newDataGridViewTextBoxColumn As New DataGridViewTextBoxColumn
+        newDataGridViewTextBoxColumn.Name = DataGridViewTextBoxColumnName
+        newDataGridViewTextBoxColumn.HeaderText = "パソコン名"
+        newDataGridViewTextBoxColumn.Width = 200
+        newDataGridViewTextBoxColumn.MaxInputLength = 20
         newDataGridViewTextBoxColumn.SortMode = DataGridViewColumnSortMode.Automatic
         newDataGridView.Columns.Add(newDataGridViewTextBoxColumn)
 
-        Dim newDataGridViewMaskedTextBoxColumn As New DataGridViewTextBoxColumn
-        newDataGridViewMaskedTextBoxColumn.Name = DataGridViewTextBoxColumnName
-        newDataGridViewMaskedTextBoxColumn.HeaderText = "パソコン名"
-        newDataGridViewMaskedTextBoxColumn.Width = 200
-        newDataGridViewMaskedTextBoxColumn.MaxInputLength = 20
+        Dim newDataGridViewMaskedTextBoxColumn As New WOLControllerControls.DataGridViewMaskedTextBoxColumn
+        newDataGridViewMaskedTextBoxColumn.Name = DataGridViewMaskedTextBoxColumnName
+        newDataGridViewMaskedTextBoxColumn.HeaderText = "MACアドレス"
+        newDataGridViewMaskedTextBoxColumn.Width = 150
+        newDataGridViewMaskedTextBoxColumn.Mask = "00-00-00-00-00-00"
         newDataGridViewMaskedTextBoxColumn.SortMode = DataGridViewColumnSortMode.Automatic
         newDataGridView.Columns.Add(newDataGridViewMaskedTextBoxColumn)
-
-        Dim newDataGridViewMaskedTextBoxColumn1 As New WOLControllerControls.DataGridViewMaskedTextBoxColumn
-        newDataGridViewMaskedTextBoxColumn1.Name = DataGridViewMaskedTextBoxColumnName
-        newDataGridViewMaskedTextBoxColumn1.HeaderText = "MACアドレス"
-        newDataGridViewMaskedTextBoxColumn1.Width = 150
-        newDataGridViewMaskedTextBoxColumn1.Mask = "00-00-00-00-00-00"
-        newDataGridViewMaskedTextBoxColumn1.SortMode = DataGridViewColumnSortMode.Automatic
-        newDataGridView.Columns.Add(newDataGridViewMaskedTextBoxColumn1)
 
         ' TabCount before the add equals the new tab's index, so grid N sits on tab N. Every
         ' lookup by DataGridView & index, and the renaming in delData, rely on this.
@@ -1585,7 +1585,7 @@ Partial Public Class frmMain
                         Next
                     End If
                 End Sub
-            newDataGridViewTextBoxColumn.SortMode = DataGridViewColumnSortMode.NotSortable
+            newDataGridViewCheckBoxColumn.SortMode = DataGridViewColumnSortMode.NotSortable
         End If
         newDataGridView.Dock = DockStyle.Fill
         newPage.Controls.Add(newDataGridView)
