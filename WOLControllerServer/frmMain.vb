@@ -833,25 +833,25 @@ Partial Public Class frmMain
 
     Private Sub datagridview_RowValidating(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
 
-        Dim row As DataGridView = CType(sender, DataGridView)
+        Dim myDataGridView As DataGridView = CType(sender, DataGridView)
         Dim strColumn As String = String.Empty
 
         Try
 
-            If e.RowIndex = row.NewRowIndex Then Exit Sub
+            If e.RowIndex = myDataGridView.NewRowIndex Then Exit Sub
 
             ' Both columns are checked here, with message boxes.
-            strColumn = Me.cellCheckData(row, e.RowIndex)
+            strColumn = Me.cellCheckData(myDataGridView, e.RowIndex)
 
             If strColumn <> String.Empty Then
 
                 ' The tab index is the suffix of the grid name. Selecting that tab brings the
                 ' failing row into view before the edit starts.
-                Me.tabGroup.SelectedTab = Me.tabGroup.TabPages(Cast.ToInt(row.Name.Replace(DataGridView, String.Empty), 0))
+                Me.tabGroup.SelectedTab = Me.tabGroup.TabPages(Cast.ToInt(myDataGridView.Name.Replace(DataGridView, String.Empty), 0))
 
-                row.Focus()
-                row.CurrentCell = row.Rows(e.RowIndex).Cells(strColumn)
-                row.BeginEdit(True)
+                myDataGridView.Focus()
+                myDataGridView.CurrentCell = myDataGridView.Rows(e.RowIndex).Cells(strColumn)
+                myDataGridView.BeginEdit(True)
                 ' Cancelling keeps the user in the row until the cell passes.
                 e.Cancel = True
             End If
@@ -866,45 +866,45 @@ Partial Public Class frmMain
         Try
 
             If e.Button = Windows.Forms.MouseButtons.Right Then
-                Dim row As DataGridView = CType(sender, DataGridView)
+                Dim myDataGridView As DataGridView = CType(sender, DataGridView)
 
                 If e.RowIndex < 0 And e.ColumnIndex < 0 Then
 
                     ' A click on the corner header selects every row and shows the delete menu.
-                    row.Rows(0).Cells(0).Selected = True '更新された開始位置設定（左上の行）
-                    row.SelectAll()
+                    myDataGridView.Rows(0).Cells(0).Selected = True '更新された開始位置設定（左上の行）
+                    myDataGridView.SelectAll()
 
                     Dim p As Point
-                    p = row.PointToClient(Cursor.Position)
+                    p = myDataGridView.PointToClient(Cursor.Position)
 
                     '「Del」メニュー表示
-                    Me.ContextMenuStripDel.Show(row, p)
+                    Me.ContextMenuStripDel.Show(myDataGridView, p)
 
                 ElseIf e.RowIndex < 0 And e.ColumnIndex = 0 Then
 
                     ' A click on the header of column 0, the checkbox column, offers check all and
                     ' uncheck all.
                     Dim p As Point
-                    p = row.PointToClient(Cursor.Position)
+                    p = myDataGridView.PointToClient(Cursor.Position)
 
-                    Me.ContextMenuStripSendCheck.Show(row, p)
+                    Me.ContextMenuStripSendCheck.Show(myDataGridView, p)
 
                 ElseIf e.RowIndex >= 0 And e.ColumnIndex < 0 Then
 
-                    row.ClearSelection()
+                    myDataGridView.ClearSelection()
 
                     Try
                         ' Setting CurrentCell throws InvalidOperationException when leaving the
                         ' current row is cancelled, as RowValidating does for an invalid row. The
                         ' menu is then not shown.
-                        row.CurrentCell = row.Rows(e.RowIndex).Cells(0)
-                        row.Rows(e.RowIndex).Selected = True
+                        myDataGridView.CurrentCell = myDataGridView.Rows(e.RowIndex).Cells(0)
+                        myDataGridView.Rows(e.RowIndex).Selected = True
 
                         '「Del」メニュー表示
                         Dim p As Point
-                        p = row.PointToClient(Cursor.Position)
+                        p = myDataGridView.PointToClient(Cursor.Position)
 
-                        Me.ContextMenuStripDel.Show(row, p)
+                        Me.ContextMenuStripDel.Show(myDataGridView, p)
 
                     Catch ex As InvalidOperationException
 
@@ -1405,42 +1405,42 @@ Partial Public Class frmMain
     ''' <summary>
     ''' チェック行のバックカラーを元に戻す
     ''' </summary>
-    ''' <param name="row">チェック対象DataGridView</param>
+    ''' <param name="grid">チェック対象DataGridView</param>
     ''' <param name="index">チェック行インデックス</param>
     ''' <post>チェックボックスを初期化</post>
     ''' <remarks></remarks>
-    Private Overloads Function cellCheckData(ByVal row As DataGridView, ByVal index As Integer) As String
-        Return cellCheckData(row, index, -1)
+    Private Overloads Function cellCheckData(ByVal grid As DataGridView, ByVal index As Integer) As String
+        Return cellCheckData(grid, index, -1)
     End Function
 
     ''' <summary>
-    ''' With setloop -1 or 0, the name and then the MAC are checked with message boxes. With a
+    ''' With columnIndex -1 or 0, the name and then the MAC are checked with message boxes. With a
     ''' column index above 0, only that column is checked and the message goes to lblStatus. Returns
     ''' the column name to focus, or an empty string.
     ''' </summary>
-    Private Overloads Function cellCheckData(ByVal row As DataGridView, ByVal index As Integer, ByVal setloop As Integer) As String
+    Private Overloads Function cellCheckData(ByVal grid As DataGridView, ByVal index As Integer, ByVal columnIndex As Integer) As String
 
         Dim myMSGSHOW As String = String.Empty
         Dim mycolumn As String = String.Empty
-        Dim myBoolean As Boolean = False
+        Dim myInvalid As Boolean = False
 
         Try
             Me.lblStatus.Text = String.Empty
             ' Column 0 is the checkbox, so only indexes above 0 name a single column to check.
-            If setloop > 0 Then
-                mycolumn = row.Columns(setloop).Name
+            If columnIndex > 0 Then
+                mycolumn = grid.Columns(columnIndex).Name
             End If
 
             If mycolumn = String.Empty Or mycolumn = DataGridViewTextBoxColumnName Then
 
-                If Cast.ToString(row.Rows(index).Cells(DataGridViewTextBoxColumnName).Value, String.Empty) = String.Empty Then
-                    myBoolean = True
+                If Cast.ToString(grid.Rows(index).Cells(DataGridViewTextBoxColumnName).Value, String.Empty) = String.Empty Then
+                    myInvalid = True
 
                     If mycolumn = String.Empty Then
                         ' The box is shown only when the cell was not already red, so repeated
                         ' validation does not repeat it. An already red cell leaves the returned
                         ' name empty.
-                        If row.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor <> Color.Red Then
+                        If grid.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor <> Color.Red Then
                             ShowMessageBox(MsgWanLanNo, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             myMSGSHOW = DataGridViewTextBoxColumnName
                         End If
@@ -1451,21 +1451,21 @@ Partial Public Class frmMain
                 End If
 
                 ' Returning here skips the MAC check while the name is invalid.
-                If myBoolean = True Then
-                    row.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor = Color.Red
+                If myInvalid = True Then
+                    grid.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor = Color.Red
                     Return myMSGSHOW
                 Else
-                    row.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor = row.DefaultCellStyle.BackColor
+                    grid.Rows(index).Cells(DataGridViewTextBoxColumnName).Style.BackColor = grid.DefaultCellStyle.BackColor
                 End If
             End If
 
             If mycolumn = String.Empty Or mycolumn = DataGridViewMaskedTextBoxColumnName Then
 
-                If Cast.ToString(row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Value, String.Empty) = String.Empty Then
-                    myBoolean = True
+                If Cast.ToString(grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Value, String.Empty) = String.Empty Then
+                    myInvalid = True
 
                     If mycolumn = String.Empty Then
-                        If row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor <> Color.Red Then
+                        If grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor <> Color.Red Then
                             ShowMessageBox(MsgWanLanMacNo, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             myMSGSHOW = DataGridViewMaskedTextBoxColumnName
                         End If
@@ -1475,13 +1475,13 @@ Partial Public Class frmMain
                     End If
                 End If
 
-                If myBoolean = False Then
+                If myInvalid = False Then
                     ' The MAC must have 12 characters once Humei is removed, matching the 12 digit
                     ' positions of the column mask.
-                    If Cast.ToString(row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Value, String.Empty).Replace(Humei, String.Empty).Length <> 12 Then
-                        myBoolean = True
+                    If Cast.ToString(grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Value, String.Empty).Replace(Humei, String.Empty).Length <> 12 Then
+                        myInvalid = True
                         If mycolumn = String.Empty Then
-                            If row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor <> Color.Red Then
+                            If grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor <> Color.Red Then
                                 ShowMessageBox(MsgWanLanMacType, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 myMSGSHOW = DataGridViewMaskedTextBoxColumnName
                             End If
@@ -1492,11 +1492,11 @@ Partial Public Class frmMain
                     End If
                 End If
 
-                If myBoolean = True Then
-                    row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor = Color.Red
+                If myInvalid = True Then
+                    grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor = Color.Red
                     Return myMSGSHOW
                 Else
-                    row.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor = row.DefaultCellStyle.BackColor
+                    grid.Rows(index).Cells(DataGridViewMaskedTextBoxColumnName).Style.BackColor = grid.DefaultCellStyle.BackColor
                 End If
             End If
 
@@ -1509,11 +1509,11 @@ Partial Public Class frmMain
         Finally
             ' This runs even after the Returns above. An invalid row gets its checkbox cleared and
             ' locked, so it cannot be picked for sending.
-            If myBoolean = True Then
-                row.Rows(index).Cells(DataGridViewCheckBoxColumnName).Value = False
-                row.Rows(index).Cells(DataGridViewCheckBoxColumnName).ReadOnly = True
+            If myInvalid = True Then
+                grid.Rows(index).Cells(DataGridViewCheckBoxColumnName).Value = False
+                grid.Rows(index).Cells(DataGridViewCheckBoxColumnName).ReadOnly = True
             Else
-                row.Rows(index).Cells(DataGridViewCheckBoxColumnName).ReadOnly = False
+                grid.Rows(index).Cells(DataGridViewCheckBoxColumnName).ReadOnly = False
             End If
         End Try
 
