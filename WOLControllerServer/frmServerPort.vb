@@ -21,7 +21,7 @@ Public Class frmServerPort
 
             ' OK only validates; the port is written to the file only by the Running and ReStart
             ' buttons.
-            Select Case IsValidDate()
+            Select Case IsValidPort()
                 Case False
                     Exit Sub
                 Case True
@@ -40,7 +40,7 @@ Public Class frmServerPort
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRunning.Click
         Try
             Me.Cursor = Cursors.WaitCursor
-            Select Case IsValidDate()
+            Select Case IsValidPort()
                 Case False
                     Exit Sub
                 Case True
@@ -82,7 +82,7 @@ Public Class frmServerPort
         Try
             Me.Cursor = Cursors.WaitCursor
 
-            Select Case IsValidDate()
+            Select Case IsValidPort()
                 Case False
                     Exit Sub
                 Case True
@@ -115,7 +115,7 @@ Public Class frmServerPort
         End Try
     End Sub
 
-    Private Function IsValidDate() As Boolean
+    Private Function IsValidPort() As Boolean
         If txtServerPort.Text = String.Empty Then
             MessageBox.Show("Please enter the port number", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             txtServerPort.Focus()
@@ -220,17 +220,17 @@ Public Class frmServerPort
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(Application.StartupPath() & "\" & "WOLControllerServer.xml")
 
-            Dim root As XmlNode = xmlDoc.DocumentElement().Item("PortNumber")
+            Dim portNumber As XmlNode = xmlDoc.DocumentElement().Item("PortNumber")
 
-            If root Is Nothing Then
-                root = xmlDoc.CreateElement("PortNumber")
-                root.InnerText = Trim(txtServerPort.Text)
-                xmlDoc.DocumentElement().AppendChild(root)
+            If portNumber Is Nothing Then
+                portNumber = xmlDoc.CreateElement("PortNumber")
+                portNumber.InnerText = Trim(txtServerPort.Text)
+                xmlDoc.DocumentElement().AppendChild(portNumber)
             Else
                 If Trim(txtServerPort.Text) = String.Empty Then
-                    txtServerPort.Text = root.InnerText
+                    txtServerPort.Text = portNumber.InnerText
                 Else
-                    root.InnerText = Trim(txtServerPort.Text)
+                    portNumber.InnerText = Trim(txtServerPort.Text)
                 End If
             End If
 
