@@ -219,7 +219,7 @@ Partial Public Class frmMain
 
                 'ワンタッチICカードの設定データを保持する
                 Me.SetteiData(Me.tabGroup.SelectedIndex).SendType = 0
-                Me.SetteiData(Me.tabGroup.SelectedIndex).Broadcast = (CType(myFrm, frmSetteiLan)).Broadcast
+                Me.SetteiData(Me.tabGroup.SelectedIndex).Broadcast = CType(myFrm, frmSetteiLan).Broadcast
 
             End If
 
@@ -262,8 +262,8 @@ Partial Public Class frmMain
 
                 'ワンタッチICカードの設定データを保持する
                 Me.SetteiData(Me.tabGroup.SelectedIndex).SendType = 1
-                Me.SetteiData(Me.tabGroup.SelectedIndex).Host = (CType(myFrm, frmSetteiWan)).Host
-                Me.SetteiData(Me.tabGroup.SelectedIndex).Port = CInt((CType(myFrm, frmSetteiWan)).Port)
+                Me.SetteiData(Me.tabGroup.SelectedIndex).Host = CType(myFrm, frmSetteiWan).Host
+                Me.SetteiData(Me.tabGroup.SelectedIndex).Port = CInt(CType(myFrm, frmSetteiWan).Port)
 
             End If
 
@@ -311,7 +311,7 @@ Partial Public Class frmMain
                 'ワンタッチICカードの設定データを保持する
                 Me.SetteiData(Index).SendType = 2
                 Me.SetteiData(Index).Host = CType(myFrm, frmSetteiWanServer).Host
-                Me.SetteiData(Index).Port = CInt((CType(myFrm, frmSetteiWanServer).Port))
+                Me.SetteiData(Index).Port = CInt(CType(myFrm, frmSetteiWanServer).Port)
                 Me.SetteiData(Index).Userid = CType(myFrm, frmSetteiWanServer).UserId
                 Me.SetteiData(Index).Pass = CType(myFrm, frmSetteiWanServer).Pass
                 Me.SetteiData(Index).GroupID = CType(myFrm, frmSetteiWanServer).GroupId
@@ -472,10 +472,10 @@ Partial Public Class frmMain
                     If myFrm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                         'タブの見出しを再描画
-                        Me.tabGroup.SelectedTab.Text = (CType(myFrm, frmSetteiLan)).GroupName
+                        Me.tabGroup.SelectedTab.Text = CType(myFrm, frmSetteiLan).GroupName
 
                         'データを更新
-                        Me.SetteiData(Index).Broadcast = (CType(myFrm, frmSetteiLan)).Broadcast
+                        Me.SetteiData(Index).Broadcast = CType(myFrm, frmSetteiLan).Broadcast
 
                     End If
 
@@ -496,11 +496,11 @@ Partial Public Class frmMain
                     If myFrm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                         'タブの見出しを再描画
-                        Me.tabGroup.SelectedTab.Text = (CType(myFrm, frmSetteiWan)).GroupName
+                        Me.tabGroup.SelectedTab.Text = CType(myFrm, frmSetteiWan).GroupName
 
                         'データを更新
-                        Me.SetteiData(Index).Host = (CType(myFrm, frmSetteiWan)).Host
-                        Me.SetteiData(Index).Port = CInt((CType(myFrm, frmSetteiWan)).Port)
+                        Me.SetteiData(Index).Host = CType(myFrm, frmSetteiWan).Host
+                        Me.SetteiData(Index).Port = CInt(CType(myFrm, frmSetteiWan).Port)
 
                     End If
 
@@ -985,7 +985,7 @@ Partial Public Class frmMain
                 Else
                     ' IPAddress.TryParse leaves Broadcast as Nothing when the text is not an
                     ' address. doBroadcast then refuses to send this LAN group.
-                    System.Net.IPAddress.TryParse(CStr(nodeGroup(Child)(XMLFile_Data_Group_WANLAN_Broadcast).InnerText), Me.SetteiData(Index).Broadcast)
+                    System.Net.IPAddress.TryParse(nodeGroup(Child)(XMLFile_Data_Group_WANLAN_Broadcast).InnerText, Me.SetteiData(Index).Broadcast)
                 End If
 
 
@@ -995,7 +995,7 @@ Partial Public Class frmMain
                     Me.SetteiData(Index).Host = String.Empty
                     nodeGroup(Child).InsertAfter(myDoc.CreateElement(XMLFile_Data_Group_WAN_Host), nodeGroup(Child)(XMLFile_Data_Group_WANLAN_Broadcast))
                 Else
-                    Me.SetteiData(Index).Host = CStr(nodeGroup(Child)(XMLFile_Data_Group_WAN_Host).InnerText)
+                    Me.SetteiData(Index).Host = nodeGroup(Child)(XMLFile_Data_Group_WAN_Host).InnerText
                 End If
 
 
@@ -1015,7 +1015,7 @@ Partial Public Class frmMain
                     Me.SetteiData(Index).Userid = String.Empty
                     nodeGroup(Child).InsertAfter(myDoc.CreateElement(XMLFile_Data_Group_ServerWan_UserId), nodeGroup(Child)(XMLFile_Data_Group_WAN_Port))
                 Else
-                    Me.SetteiData(Index).Userid = CStr(nodeGroup(Child)(XMLFile_Data_Group_ServerWan_UserId).InnerText)
+                    Me.SetteiData(Index).Userid = nodeGroup(Child)(XMLFile_Data_Group_ServerWan_UserId).InnerText
                 End If
 
 
@@ -1026,8 +1026,7 @@ Partial Public Class frmMain
                     nodeGroup(Child).InsertAfter(myDoc.CreateElement(XMLFile_Data_Group_ServerWan_Pass), nodeGroup(Child)(XMLFile_Data_Group_ServerWan_UserId))
                 Else
                     '復号
-                    Dim myStr As String = EncryptDecrypt.DecryptString(CStr(nodeGroup(Child)(XMLFile_Data_Group_ServerWan_Pass).InnerText), Kagi)
-                    Me.SetteiData(Index).Pass = myStr
+                    Me.SetteiData(Index).Pass = EncryptDecrypt.DecryptString(nodeGroup(Child)(XMLFile_Data_Group_ServerWan_Pass).InnerText, Kagi)
                 End If
 
 
@@ -1183,7 +1182,7 @@ Partial Public Class frmMain
         myDoc.Load(System.Windows.Forms.Application.StartupPath & kBunki)
 
         'タグを取得
-        Dim nodeGroup As Xml.XmlNodeList = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & "=" & CStr(Chr(34)) & Index.ToString & CStr(Chr(34)) & "]")
+        Dim nodeGroup As Xml.XmlNodeList = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & "=" & Chr(34) & Index.ToString & Chr(34) & "]")
 
         ' No group with this key exists yet, so one is built in the order title, tab type,
         ' broadcast, host, port, user id, password, group id, computer list. Elements are found by
@@ -1207,7 +1206,7 @@ Partial Public Class frmMain
             myDoc(XMLFile_Data).AppendChild(myElement)
 
             ' The query is run again so nodeGroup(0) is the element just appended.
-            nodeGroup = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & "=" & CStr(Chr(34)) & Index.ToString & CStr(Chr(34)) & "]")
+            nodeGroup = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & "=" & Chr(34) & Index.ToString & Chr(34) & "]")
 
             'グループ名
             txt = myDoc.CreateTextNode(Me.tabGroup.TabPages(Index).Text)
@@ -1248,7 +1247,7 @@ Partial Public Class frmMain
                 myEncrypt = String.Empty
             Else
                 '暗号化
-                myEncrypt = EncryptDecrypt.EncryptString(CStr(Me.SetteiData(Index).Pass), Kagi, False)
+                myEncrypt = EncryptDecrypt.EncryptString(Me.SetteiData(Index).Pass, Kagi, False)
             End If
 
             txt = myDoc.CreateTextNode(myEncrypt)
@@ -1289,7 +1288,7 @@ Partial Public Class frmMain
                 myEncrypt = String.Empty
             Else
                 '暗号化
-                myEncrypt = EncryptDecrypt.EncryptString(CStr(Me.SetteiData(Index).Pass), Kagi, False)
+                myEncrypt = EncryptDecrypt.EncryptString(Me.SetteiData(Index).Pass, Kagi, False)
             End If
 
             nodeGroup(0)(XMLFile_Data_Group_ServerWan_Pass).InnerText = myEncrypt
@@ -1365,7 +1364,7 @@ Partial Public Class frmMain
         myDoc.Load(Application.StartupPath & kBunki)
 
         'ノードを取得
-        Dim myNode As Xml.XmlNodeList = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & ">=" & CStr(Chr(34)) & Index.ToString & CStr(Chr(34)) & "]")
+        Dim myNode As Xml.XmlNodeList = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group & "[@" & XMLFile_Data_Group_Key & ">=" & Chr(34) & Index.ToString & Chr(34) & "]")
 
         ' The list holds the deleted group and every group after it, because XPath compares the
         ' key as a number here. Example: deleting 1 among keys 0 to 3 removes key 1 and turns keys

@@ -142,7 +142,7 @@ Public Class frmSetteiWanServer
                     End If
                     If CDbl(msGroupId) >= 0 Then
 
-                        lsMsg = String.Concat("GET:", txtUserId.Text, ":", txtPass.Text, ":", msGroupId.ToString)
+                        lsMsg = String.Concat("GET:", txtUserId.Text, ":", txtPass.Text, ":", msGroupId)
                         'PC一覧取得
                         If Not Tcp.SendSockets(txtHost.Text, CInt(txtPort.Text), lsMsg, lsMsg, "0", True) Then
 

@@ -126,7 +126,7 @@ Public Class frmUserKanri
             strGroups = String.Empty
             If lstGroup.SelectedItems.Count > 0 Then
                 ' Example: selecting the first and third groups stores "0,2".
-                strGroups = CStr(lstGroup.SelectedIndices(0).ToString)
+                strGroups = lstGroup.SelectedIndices(0).ToString
                 For idx = 1 To lstGroup.SelectedItems.Count - 1
                     strGroups = strGroups & "," & lstGroup.SelectedIndices(idx).ToString
                 Next
@@ -179,7 +179,7 @@ Public Class frmUserKanri
             myUsers.Item(idx).Item("biko") = txtBiko.Text
             strGroups = String.Empty
             If lstGroup.SelectedItems.Count > 0 Then
-                strGroups = CStr(lstGroup.SelectedIndices(0).ToString)
+                strGroups = lstGroup.SelectedIndices(0).ToString
                 For i = 1 To lstGroup.SelectedItems.Count - 1
                     strGroups = strGroups & "," & lstGroup.SelectedIndices(i).ToString
                 Next
@@ -291,7 +291,6 @@ Public Class frmUserKanri
     ''' <remarks>成否</remarks>
     Private Function XmlWrite() As Boolean
         Dim i As Integer
-        Dim elmUsers As XML.XmlNode
         Dim work As String
         Dim xtxt As XML.XmlText
         Dim xwriter As XML.XmlTextWriter
@@ -328,18 +327,17 @@ Public Class frmUserKanri
             xelm = xdoc.CreateElement(Commons.nmUserInfo)
             ' The existing file's root element must be named myUsers.
             xdoc.Item("myUsers").AppendChild(xelm)
-            elmUsers = xelm
             xtxt = xdoc.CreateTextNode(CStr(myUsers.Item(i)("userid")))
-            elmUsers.AppendChild(xdoc.CreateElement("userid")).AppendChild(xtxt)
+            xelm.AppendChild(xdoc.CreateElement("userid")).AppendChild(xtxt)
             ' Only the password is encrypted. The ID, notes and groups are written as plain text.
             work = Cast.ToString(myUsers.Item(i)("userpass"), String.Empty)
             work = EncryptDecrypt.EncryptString(work, Commons.keyEncrypt, False)
             xtxt = xdoc.CreateTextNode(work)
-            elmUsers.AppendChild(xdoc.CreateElement("userpass")).AppendChild(xtxt)
+            xelm.AppendChild(xdoc.CreateElement("userpass")).AppendChild(xtxt)
             xtxt = xdoc.CreateTextNode(CStr(myUsers.Item(i)("biko")))
-            elmUsers.AppendChild(xdoc.CreateElement("biko")).AppendChild(xtxt)
+            xelm.AppendChild(xdoc.CreateElement("biko")).AppendChild(xtxt)
             xtxt = xdoc.CreateTextNode(CStr(myUsers.Item(i)("groups")))
-            elmUsers.AppendChild(xdoc.CreateElement("groups")).AppendChild(xtxt)
+            xelm.AppendChild(xdoc.CreateElement("groups")).AppendChild(xtxt)
         Next
 
         ' Load has already read the file, so it can be reopened here and overwritten.
