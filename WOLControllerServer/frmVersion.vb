@@ -1,6 +1,6 @@
 Public NotInheritable Class frmVersion
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVersion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '　製品名をタイトルに設定する
         Dim title As String
         If My.Application.Info.Title <> "" Then
