@@ -98,21 +98,21 @@ Partial Public Class frmMainServer
             Me.mvwUsers = GetUserDataView()
             ' The view is replaced before the file check, so a missing file leaves an empty list.
             ' Each call starts from a fresh table, so reloading never duplicates rows.
-            If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath + "\WOLControl.xml") = False Then
+            If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath + Commons.myUserFile) = False Then
                 Exit Sub
             End If
             doc = New XmlDocument
             ' With no resolver, external DTDs and entities in the file are not fetched.
             doc.XmlResolver = Nothing
-            doc.Load(System.Windows.Forms.Application.StartupPath + "\WOLControl.xml")
-            nodes = doc.DocumentElement.SelectNodes("account")
+            doc.Load(System.Windows.Forms.Application.StartupPath + Commons.myUserFile)
+            nodes = doc.DocumentElement.SelectNodes(Commons.nmUserInfo)
             For i As Integer = 0 To nodes.Count - 1
                 drData = mvwUsers.AddNew
 
                 drData.BeginEdit()
                 drData.Item("userid") = nodes(i).Item("userid").InnerText
                 Password = nodes(i).Item("userpass").InnerText
-                Password = EncryptDecrypt.DecryptString(Password, "gtas")
+                Password = EncryptDecrypt.DecryptString(Password, Commons.keyEncrypt)
                 drData.Item("userpass") = Password
                 drData.Item("biko") = nodes(i).Item("biko").InnerText
                 drData.Item("groups") = nodes(i).Item("groups").InnerText
@@ -123,7 +123,7 @@ Partial Public Class frmMainServer
             ' Malformed XML deletes the settings file, so the next load starts with no users.
             ' Other errors, such as a missing child element, go to the caller, and the form load
             ' then shows them and closes the window.
-            System.IO.File.Delete(System.Windows.Forms.Application.StartupPath + "\WOLControl.xml")
+            System.IO.File.Delete(System.Windows.Forms.Application.StartupPath + Commons.myUserFile)
         Catch exp As Exception
             Throw exp
         End Try
