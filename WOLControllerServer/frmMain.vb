@@ -629,7 +629,7 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="sender">イベント発生元</param>
     ''' <param name="e">イベント引数</param>
-    Private Sub mnuWebSite_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuWOLCSite.Click
+    Private Sub mnuWOLCSite_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuWOLCSite.Click
 
         Try
 
