@@ -12,14 +12,14 @@ Partial Public NotInheritable Class WolService
     ''' Declares one element at index 0, because a VB array bound is the upper index and not the
     ''' count.
     ''' </summary>
-    Private mLstRecorders(0) As HostModels.HostInfo
+    Private mLstGroups(0) As HostModels.HostInfo
     Private ServerListenDataView As DataView
     Private ServerSelected As Integer
     Private m_objTcpPublicServer As TcpListener
     ''' <summary>
     ''' Holds eleven slots, indices 0 to 10.
     ''' </summary>
-    Private m_vReceiveBuffer(10) As ClientState
+    Private m_vClients(10) As ClientState
 
     Public Sub New()
         MyBase.New()
@@ -141,13 +141,13 @@ Partial Public NotInheritable Class WolService
         ServerListenDataView = New DataView(myUsers, String.Empty, "userid", DataViewRowState.CurrentRows)
 
         'グループ: LAN groups keep their broadcast address in IpAddress, WAN groups their host and port
-        mLstRecorders = New HostModels.HostInfo() {}
+        mLstGroups = New HostModels.HostInfo() {}
         If IO.File.Exists(myFolder & kBunki) Then
             myDoc.Load(myFolder & kBunki)
             Dim nodeGroup As Xml.XmlNodeList = myDoc.DocumentElement.SelectNodes(XMLFile_Data_Group)
-            ReDim mLstRecorders(nodeGroup.Count - 1)
+            ReDim mLstGroups(nodeGroup.Count - 1)
             For i As Integer = 0 To nodeGroup.Count - 1
-                With mLstRecorders(i)
+                With mLstGroups(i)
                     .Id = CInt(nodeGroup(i).Attributes(XMLFile_Data_Group_Key).InnerText)
                     .DisplayName = nodeGroup(i)(XMLFile_Data_Group_Title).InnerText
                     Select Case Cast.ToInt(nodeGroup(i)(XMLFile_Data_Group_Tab_Type).InnerText, 0)
@@ -178,10 +178,10 @@ Partial Public NotInheritable Class WolService
     ''' </summary>
     Private Sub dbg_stopServers()
         If m_objTcpPublicServer IsNot Nothing Then m_objTcpPublicServer.Stop()
-        SyncLock m_vReceiveBuffer
-            For i As Integer = 0 To m_vReceiveBuffer.GetUpperBound(0)
-                If m_vReceiveBuffer(i) IsNot Nothing Then m_vReceiveBuffer(i)._client.Close()
-                m_vReceiveBuffer(i) = Nothing
+        SyncLock m_vClients
+            For i As Integer = 0 To m_vClients.GetUpperBound(0)
+                If m_vClients(i) IsNot Nothing Then m_vClients(i)._client.Close()
+                m_vClients(i) = Nothing
             Next
         End SyncLock
     End Sub
@@ -191,7 +191,7 @@ Partial Public NotInheritable Class WolService
     End Sub
 
     ''' <summary>
-    ''' Takes a client into a free slot of m_vReceiveBuffer and answers it on a pool thread; with
+    ''' Takes a client into a free slot of m_vClients and answers it on a pool thread; with
     ''' every slot busy the client is closed unanswered.
     ''' </summary>
     Private Sub OnAccept(ByVal ar As IAsyncResult)
@@ -205,14 +205,14 @@ Partial Public NotInheritable Class WolService
         End Try
         myListener.BeginAcceptTcpClient(AddressOf OnAccept, myListener)
 
-        SyncLock m_vReceiveBuffer
-            Dim i As Integer = Array.IndexOf(m_vReceiveBuffer, Nothing)
+        SyncLock m_vClients
+            Dim i As Integer = Array.IndexOf(m_vClients, Nothing)
             If i < 0 Then
                 myClient.Close()
                 Return
             End If
-            m_vReceiveBuffer(i) = New ClientState With {._clientId = i, ._client = myClient, ._stream = myClient.GetStream, ._view = ServerListenDataView, ._hostList = mLstRecorders}
-            Threading.ThreadPool.QueueUserWorkItem(AddressOf Receive, m_vReceiveBuffer(i))
+            m_vClients(i) = New ClientState With {._clientId = i, ._client = myClient, ._stream = myClient.GetStream, ._view = ServerListenDataView, ._hostList = mLstGroups}
+            Threading.ThreadPool.QueueUserWorkItem(AddressOf Receive, m_vClients(i))
         End SyncLock
     End Sub
 
@@ -243,8 +243,8 @@ Partial Public NotInheritable Class WolService
             WriteLogEvent(ex.ToString)
         Finally
             myState._client.Close()
-            SyncLock m_vReceiveBuffer
-                If m_vReceiveBuffer(myState._clientId) Is myState Then m_vReceiveBuffer(myState._clientId) = Nothing
+            SyncLock m_vClients
+                If m_vClients(myState._clientId) Is myState Then m_vClients(myState._clientId) = Nothing
             End SyncLock
         End Try
     End Sub
